@@ -1,0 +1,2 @@
+Public Class Class_Allgemein
+End Class
