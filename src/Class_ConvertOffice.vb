@@ -74,6 +74,7 @@ Public Class Class_ConvertOffice
                     ' keine Unterordner .. nur den ersten Ordner speichern
                     vfolders(0) = vdir
                 Else
+                    vfolders(0) = vdir
                     'Unterverzeichnisse ermitteln und speichern
                     Call get_subfolders(vdir)
                 End If
@@ -89,6 +90,10 @@ Public Class Class_ConvertOffice
         status_fehler_show("", False)
         If dt_dateien.Rows.Count > 0 Then
             f.Button1.Enabled = True
+            f.btn_excel.Visible = True
+            f.lbl_excel.Visible = True
+            f.btn_clipboard.Visible = True
+            f.lbl_clipboard.Visible = True
         End If
         f.lbl_anzahl.Text = dt_dateien.Rows.Count & " Dateien"
     End Sub

@@ -124,7 +124,7 @@ Public Class start
                 End If
 
             End If
-            If Me.Word.Checked = True Then
+            If Me.Word.Checked = True Or Me.all.Checked = True Then
                 If Class_h.ini_schreiben(vini_datei, "word", "1") = False Then
                     h.status_fehler_show(Class_h.error_description, True)
                     Exit Sub
@@ -136,7 +136,7 @@ Public Class start
                 End If
 
             End If
-            If Me.Excel.Checked = True Then
+            If Me.Excel.Checked = True Or Me.all.Checked = True Then
                 If Class_h.ini_schreiben(vini_datei, "excel", "1") = False Then
                     h.status_fehler_show(Class_h.error_description, True)
                     Exit Sub
@@ -247,9 +247,9 @@ Public Class start
                     Exit Sub
                 End Try
                 Try
-                    ' The array is written in one call to the block of zeilen rows by spalten
-                    ' columns starting at A1, with the header row on top.
-                    objExcel.Application.Range("A1").Resize(zeilen, spalten).Value = xarr
+                    ' The array is written in one call to the block of zeilen + 1 rows by
+                    ' spalten columns starting at A1, the header row on top of the grid rows.
+                    objExcel.Application.Range("A1").Resize(zeilen + 1, spalten).Value = xarr
                 Catch ex As Exception
                     xtext_fehler = "Array einfügen (" & Err.Description & ")."
                     h.status_fehler_show(xtext_fehler, True)

@@ -20,8 +20,8 @@ Public Class Excel_Application
     ''' Range("B2") is one cell; Range(from, to) spans two ranges.
     ''' </summary>
     Public Function Range(ByVal Cell1 As Object, Optional ByVal Cell2 As Object = Nothing) As Range
-        Dim von As Range = Cell1
-        If TypeOf Cell1 Is String Then
+        Dim von As Range = TryCast(Cell1, Range)
+        If von Is Nothing Then
             Dim buchstaben As String = New String(CStr(Cell1).TakeWhile(AddressOf Char.IsLetter).ToArray())
             Dim spalte As Integer = buchstaben.ToUpper().Aggregate(0, Function(n, c) n * 26 + Asc(c) - 64)
             von = New Range(Me, CInt(Mid(Cell1, buchstaben.Length + 1)), spalte, 1, 1)

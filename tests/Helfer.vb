@@ -34,7 +34,8 @@ Module Helfer
     End Sub
 
     ''' <summary>
-    ''' Answers the next message box with its button for antwort; its caption is added to the list.
+    ''' Answers the next message box with its button for antwort (Mono's buttons carry the English
+    ''' name of the answer); its caption is added to the list.
     ''' </summary>
     Function Antworten(ByVal antwort As DialogResult) As List(Of String)
         Dim titel As New List(Of String)
@@ -42,7 +43,7 @@ Module Helfer
         AddHandler timer.Tick, Sub()
                                    For Each box As Form In Application.OpenForms
                                        For Each knopf As Button In box.Controls.OfType(Of Button)()
-                                           If box IsNot f AndAlso knopf.DialogResult = antwort Then
+                                           If box IsNot f AndAlso knopf.Text = antwort.ToString() Then
                                                timer.Stop()
                                                titel.Add(box.Text)
                                                knopf.PerformClick()
@@ -56,11 +57,14 @@ Module Helfer
     End Function
 
     ''' <summary>
-    ''' A fresh start form, shown, with the settings file removed and a new empty folder to work in.
+    ''' A fresh start form, shown, with Word and Excel started as at the program's start, the
+    ''' settings file removed and a new empty folder to work in.
     ''' </summary>
     Function Neuer_Start() As String
         f = New start
         f.Show()
+        vexcel_use = True
+        start_08()
         vconvert_macro = False
         vini_datei = Class_h.programm_verzeichnis & Class_h.programm_datei & ".ini"
         IO.File.Delete(vini_datei)
@@ -77,6 +81,16 @@ Module Helfer
         inhalt.AddRange(New Byte(503) {})
         If makro Then inhalt.AddRange(Text.Encoding.Unicode.GetBytes("_VBA_PROJECT"))
         IO.File.WriteAllBytes(pfad, inhalt.ToArray())
+    End Sub
+
+    ''' <summary>
+    ''' Types the folder into the folder field and leaves it, as a user does.
+    ''' </summary>
+    Sub Ordner_eingeben(ByVal ordner As String)
+        f.Verzeichnis.Focus()
+        f.Verzeichnis.Text = ordner
+        f.Dateien.Focus()
+        Application.DoEvents()
     End Sub
 
     Function Spalte(ByVal name As String) As List(Of String)
