@@ -225,6 +225,7 @@ Public Class Class_ConvertOffice
                 vBackupDirect = vverzeichnis & vBackup_Directory
                 If Right(vBackupDirect, 1) <> "\" Then vBackupDirect = vBackupDirect & "\" & vname
                 vOK = True
+                vdateiname_konvertiert = ""
                 ' Shortened name used only in messages: a 40-character name becomes its first 24
                 ' characters, "..." and its extension, e.g. ".xls".
                 If Len(vname) > 30 Then
@@ -428,7 +429,6 @@ Line_start_02_convert_Ende:
             ' The ID column stays in the table but is hidden in the grid.
             With f.Dateien.Columns("ID")
                 .Visible = False
-                .Width = 0
                 .ReadOnly = True
             End With
             With f.Dateien.Columns("Datei")
