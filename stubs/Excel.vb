@@ -45,9 +45,10 @@ Public Class Excel_Application
         Set(ByVal value As Boolean)
             _visible = value
             If Not value OrElse zellen.Count = 0 Then Exit Property
+            Dim spalten As Integer = zellen.Keys.Max(Function(k) k.Item2)
             For z As Integer = 1 To zellen.Keys.Max(Function(k) k.Item1)
                 Dim zeile As New List(Of String)
-                For s As Integer = 1 To zellen.Keys.Max(Function(k) k.Item2)
+                For s As Integer = 1 To spalten
                     Dim wert As Object = Nothing
                     zellen.TryGetValue((z, s), wert)
                     zeile.Add(Convert.ToString(wert))

@@ -11,12 +11,20 @@ Public Class Dateiliste_Tests
         Return ordner
     End Function
 
+    ''' <summary>
+    ''' The folder above, listed with "Alle".
+    ''' </summary>
+    Private Function Alle_gelistet() As String
+        Dim ordner As String = Ordner_mit_Dateien()
+        f.all.Checked = True
+        Ordner_eingeben(ordner)
+        Return ordner
+    End Function
+
     <Fact>
     Sub Liste_zeigt_die_gewaehlten_Dateien_des_Ordners_und_seiner_Unterordner()
         Auf_UI(Sub()
-                   Dim ordner As String = Ordner_mit_Dateien()
-                   f.all.Checked = True
-                   Ordner_eingeben(ordner)
+                   Dim ordner As String = Alle_gelistet()
                    Assert.Equal({"x.doc", "y.xls"}, Spalte("Datei").OrderBy(Function(d) d))
                    Assert.Equal("2 Dateien", f.lbl_anzahl.Text)
                    Assert.True(f.Button1.Enabled)
@@ -90,9 +98,7 @@ Public Class Dateiliste_Tests
     <Fact>
     Sub Excel_Ausgabe_bekommt_die_Kopfzeile_und_jede_Zeile()
         Auf_UI(Sub()
-                   Dim ordner As String = Ordner_mit_Dateien()
-                   f.all.Checked = True
-                   Ordner_eingeben(ordner)
+                   Dim ordner As String = Alle_gelistet()
                    Dim ausgabe As New IO.StringWriter()
                    Dim konsole As IO.TextWriter = Console.Out
                    Console.SetOut(ausgabe)
@@ -110,9 +116,7 @@ Public Class Dateiliste_Tests
     <Fact>
     Sub Zwischenablage_bekommt_die_Kopfzeile_und_jede_Zeile()
         Auf_UI(Sub()
-                   Dim ordner As String = Ordner_mit_Dateien()
-                   f.all.Checked = True
-                   Ordner_eingeben(ordner)
+                   Dim ordner As String = Alle_gelistet()
                    f.btn_clipboard.PerformClick()
                    Dim text As String = Clipboard.GetText()
                    Assert.Contains("Datei" & vbTab & "Verzeichnis", text)
