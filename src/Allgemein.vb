@@ -173,6 +173,8 @@ Module Allgemein
         v_db_name = class_h.ini_einlesen(vini_datei, "SQL_DB")
         v_db_user = class_h.ini_einlesen(vini_datei, "SQL_User")
         v_db_pwd = class_h.ini_einlesen(vini_datei, "SQL_pwd")
+        vMail_SMTP_user = class_h.ini_einlesen(vini_datei, "Mail_SMTP_user")
+        vMail_SMTP_pwd = class_h.ini_einlesen(vini_datei, "Mail_SMTP_pwd")
 
         Dim value As String = class_h.ini_einlesen(vini_datei, "credentials_crypt")
         If value <> "" Then
@@ -181,9 +183,9 @@ Module Allgemein
             End If
         End If
 
-        ' ----- Override -----
-        v_db_user = "sa"
-        ' ----- override end -----
+        ' ----- Default -----
+        If v_db_user = "" Then v_db_user = "sa"
+        ' ----- Default end -----
 
 
         Return True

@@ -218,7 +218,7 @@ Public Class Class_ConvertOffice
             Dim vdateiname_konvertiert As String = ""
             Dim vdateiname_neu As String = ""
             For i As Integer = 0 To dt_dateien.Rows.Count - 1
-                status_show("Datei '" & vname & " konvertieren (" & i & " / " & vanzahl & ")", False)
+                status_show("Datei '" & dt_dateien.Rows(i).Item("Datei") & " konvertieren (" & i & " / " & vanzahl & ")", False)
                 vname = dt_dateien.Rows(i).Item("Datei")
                 vverzeichnis = dt_dateien.Rows(i).Item("verzeichnis")
                 If Right(vverzeichnis, 1) <> "\" Then vverzeichnis = vverzeichnis & "\"
@@ -283,6 +283,12 @@ Public Class Class_ConvertOffice
                     Catch ex As Exception
                         vOK = False
                         dt_dateien.Rows(i).Item("Error_text") = Err.Description
+                        ' A document left open by a failed SaveAs is closed; after a failed Open
+                        ' this Close fails and is ignored.
+                        Try
+                            objDoc.Close(SaveChanges:=False)
+                        Catch
+                        End Try
                     End Try
                     If vOK = False Then
                         If Class_h_file.exists(vdateiname_konvertiert) Then
@@ -329,6 +335,13 @@ Public Class Class_ConvertOffice
                         Catch ex As Exception
                             vOK = False
                             dt_dateien.Rows(i).Item("Error_text") = Err.Description
+                            ' A workbook left open by a failed SaveAs is closed and the alerts
+                            ' switched back on; after a failed Open this Close fails and is ignored.
+                            Try
+                                objXls.Close(False)
+                                objExcel.Application.DisplayAlerts = True
+                            Catch
+                            End Try
                         End Try
                         If vOK = False Then
                             If Class_h_file.exists(vdateiname_konvertiert) Then

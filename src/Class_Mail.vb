@@ -121,8 +121,8 @@ Public Class Class_Mail
             Dim xport As Integer = 587
             Dim xuser As String = ""
             Dim xpass As String = ""
-            xuser = "status@sender.example"
-            xpass = "<SMTP_PASSWORD>"
+            xuser = Allgemein.vMail_SMTP_user
+            xpass = Allgemein.vMail_SMTP_pwd
 
             'Mailempfänger
             Dim xalt As String = xto
@@ -148,9 +148,8 @@ Public Class Class_Mail
                             Exit For
                         Else
                             xto = Left(xalt, xpos - 1)
-                            ' An empty entry such as "a;;b" makes Add throw, so the outer Catch
-                            ' runs and no mail is sent.
-                            newMail.To.Add(Trim(xto))
+                            ' An empty entry such as "a;;b" is skipped, as Add would throw on it.
+                            If Trim(xto) <> "" Then newMail.To.Add(Trim(xto))
                             xalt = Mid(xalt, xpos + 1)
                         End If
                     Next
@@ -174,7 +173,7 @@ Public Class Class_Mail
                             Exit For
                         Else
                             xcc = Left(yalt, ypos - 1)
-                            newMail.CC.Add(Trim(xcc))
+                            If Trim(xcc) <> "" Then newMail.CC.Add(Trim(xcc))
                             yalt = Mid(yalt, ypos + 1)
                         End If
                     Next

@@ -114,7 +114,11 @@ Public Class Class_h_print
         Return xdefaultprinter
     End Function
 
-    Public Shared Sub printer_set_default(xdruckername As String)
+    ''' <summary>
+    ''' Returns False, with the error in Class_h.error_description, when WMI fails.
+    ''' </summary>
+    Public Shared Function printer_set_default(xdruckername As String) As Boolean
+        printer_set_default = False
         Try
             Dim xcomputer As String = "."
             Dim objWMIService As Object = GetObject("winmgmts:{impersonationLevel=impersonate}!\\" & xcomputer & "\root\cimv2")
@@ -124,9 +128,11 @@ Public Class Class_h_print
             For Each objPrinter In objPrinters
                 objPrinter.SetDefaultPrinter()
             Next
+            printer_set_default = True
         Catch ex As Exception
+            Class_h.error_description = ex.Message
         End Try
-    End Sub
+    End Function
 
     ''' <summary>
     ''' Returns Nothing both when no printers exist and when WMI fails, so callers must check for

@@ -56,6 +56,7 @@ Public Class Credentials_crypt
             MsgBox("Die Zugansgdaten (verschlüsselt) wurden in die Zwischenablage kopiert.", MsgBoxStyle.Information, "Zugansgdaten verschlüsseln")
 
         Catch ex As Exception
+            MsgBox(Err.Description, MsgBoxStyle.Critical, "Zugansgdaten verschlüsseln")
 
         End Try
 
@@ -103,9 +104,12 @@ Public Class Credentials_crypt
 
             ' ########################################################
 
-            Class_h.ini_schreiben(vini_datei, "credentials_crypt", "1")
-            Class_h.ini_schreiben(vini_datei, vcredentials_crypt_field_user, t_enc_user)
-            Class_h.ini_schreiben(vini_datei, vcredentials_crypt_field_pwd, t_enc_pwd)
+            If Class_h.ini_schreiben(vini_datei, "credentials_crypt", "1") = False OrElse
+               Class_h.ini_schreiben(vini_datei, vcredentials_crypt_field_user, t_enc_user) = False OrElse
+               Class_h.ini_schreiben(vini_datei, vcredentials_crypt_field_pwd, t_enc_pwd) = False Then
+                MsgBox(Class_h.error_description, MsgBoxStyle.Critical, t_title)
+                Exit Sub
+            End If
 
             ' The current session gets the plain values, set only after all three settings are
             ' written.

@@ -192,17 +192,22 @@ Public Class Class_h_db_sql_server
                     server_version_text = server_version_text & "/ Ver. " & xversion_sql_server & ")"
                 Case "12"
                     'SQL Server 2014
-                    server_version_text = " (SQL Server 2014 " & xmssql_variante & xmssql_x86 & "/ Ver. " & xversion_sql_server & ")"
+                    server_version_text = " (SQL Server 2014 " & xmssql_variante & xmssql_x86
                     If CDbl(zw(2)) < 4100 Then
                     Else
                         'SP1 21.05.2015
                         server_version_text = server_version_text & "SP1 "
                     End If
+                    server_version_text = server_version_text & "/ Ver. " & xversion_sql_server & ")"
                 Case "13"
                     'SQL Server 2016 
-                    server_version_text = " (SQL Server 2016 " & xmssql_variante & xmssql_x86 & "/ Ver. " & xversion_sql_server & ")"
-                    'SP1  16.11.2016
-                    server_version_text = server_version_text & "SP1 "
+                    server_version_text = " (SQL Server 2016 " & xmssql_variante & xmssql_x86
+                    If CDbl(zw(2)) < 4001 Then
+                    Else
+                        'SP1  16.11.2016
+                        server_version_text = server_version_text & "SP1 "
+                    End If
+                    server_version_text = server_version_text & "/ Ver. " & xversion_sql_server & ")"
 
                 ' An unknown major version is described by the product name taken from @@VERSION.
                 Case Else
@@ -260,7 +265,7 @@ Public Class Class_h_db_sql_server
             list_index = tab
             myconn.Close()
         Catch objException As Exception
-            Class_h_log.write_log(True, Allgemein.vlog_file, Allgemein.vlog_table, True, "SQL_Server", "list_index()", Err.Description)
+            Class_h_log.write_log(Allgemein.vlog_eventlog, Allgemein.vlog_file, Allgemein.vlog_table, True, "SQL_Server", "list_index()", Err.Description)
             Class_h.error_description = Err.Description
             list_index = Nothing
             myconn.Close()
@@ -415,7 +420,7 @@ Public Class Class_h_db_sql_server
 
                         ' Each table opens its own connection through table_size, so the time
                         ' taken grows with the number of tables.
-                        tab_size = table_size(xserver, xinstance, xdb, tab.Rows(ir)("TABLE_NAME"), xuser, xpwd)
+                        tab_size = table_size(xserver, xinstance, xdb, "[" & tab.Rows(ir)("TABLE_OWNER") & "].[" & tab.Rows(ir)("TABLE_NAME") & "]", xuser, xpwd)
                         tab.Rows(ir)("server") = xserver
                         tab.Rows(ir)("Datenbank") = xdb
                         ' sp_spaceused returns sizes as text such as "16 KB", so the unit is

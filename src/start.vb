@@ -233,6 +233,7 @@ Public Class start
                     xtext_fehler = "MS Excel kann nicht initialisiert werden (" & Err.Description & ")."
                     h.status_fehler_show(xtext_fehler, True)
                     objExcel = Nothing
+                    Application.UseWaitCursor = False
                 End Try
             End If
             If Not objExcel Is Nothing Then
@@ -241,9 +242,14 @@ Public Class start
                 Catch ex As Exception
                     xtext_fehler = "Workbooks add (" & Err.Description & ")."
                     h.status_fehler_show(xtext_fehler, True)
-                    ' The reference is dropped so that the next click starts a fresh Excel
-                    ' instance.
+                    ' The hidden instance is quit and the reference dropped, so that the next
+                    ' click starts a fresh Excel instance.
+                    Try
+                        objExcel.Application.Quit()
+                    Catch
+                    End Try
                     objExcel = Nothing
+                    Application.UseWaitCursor = False
                     Exit Sub
                 End Try
                 Try
@@ -254,6 +260,7 @@ Public Class start
                     xtext_fehler = "Array einfügen (" & Err.Description & ")."
                     h.status_fehler_show(xtext_fehler, True)
                     objExcel = Nothing
+                    Application.UseWaitCursor = False
                     Exit Sub
                 End Try
                 Try

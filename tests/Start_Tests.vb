@@ -7,7 +7,7 @@ Public Class Start_Tests
                    f = New start
                    Dim log As String = Class_h.programm_verzeichnis & "ConvertOffice.log"
                    IO.File.Delete(log)
-                   IO.File.WriteAllLines(Class_h.programm_verzeichnis & "ConvertOffice.exe.ini", {"word=1", "excel=1", "recursive=1"})
+                   IO.File.WriteAllLines(Class_h.programm_verzeichnis & "ConvertOffice.exe.ini", {"word=1", "excel=1", "recursive=1", "SQL_User=konto"})
                    Dim gesehen As String = ""
                    Dim timer As New Timer With {.Interval = 100}
                    AddHandler timer.Tick, Sub()
@@ -19,6 +19,7 @@ Public Class Start_Tests
                    timer.Start()
                    Allgemein.main()
                    Assert.Equal("ConvertOffice 0.01 Alle=True Subdirs=True Konvertieren=False", gesehen)
+                   Assert.Equal("konto", v_db_user)
                    Assert.Contains(IO.File.ReadAllLines(log), Function(z) z.Contains("Start_01") AndAlso z.Contains("Version=0.01"))
                End Sub)
     End Sub
