@@ -218,8 +218,8 @@ Public Class Class_ConvertOffice
             Dim vdateiname_konvertiert As String = ""
             Dim vdateiname_neu As String = ""
             For i As Integer = 0 To dt_dateien.Rows.Count - 1
-                status_show("Datei '" & dt_dateien.Rows(i).Item("Datei") & " konvertieren (" & i & " / " & vanzahl & ")", False)
                 vname = dt_dateien.Rows(i).Item("Datei")
+                status_show("Datei '" & vname & " konvertieren (" & i & " / " & vanzahl & ")", False)
                 vverzeichnis = dt_dateien.Rows(i).Item("verzeichnis")
                 If Right(vverzeichnis, 1) <> "\" Then vverzeichnis = vverzeichnis & "\"
                 vBackupDirect = vverzeichnis & vBackup_Directory
