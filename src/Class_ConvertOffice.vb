@@ -35,34 +35,34 @@ Public Class Class_ConvertOffice
         ' start again at 1.
         dt_dateien = New Data.DataTable
         dt_dateien.TableName = "dateien"
-        Dim col_key As DataColumn = New DataColumn
-        col_key = New DataColumn
-        With col_key
+        Dim xcolumn As DataColumn = New DataColumn
+        xcolumn = New DataColumn
+        With xcolumn
             .ColumnName = "ID"
             .DataType = System.Type.GetType("System.Int32")
             .AutoIncrement = True
             .AutoIncrementSeed = 1
             .AutoIncrementStep = 1
         End With
-        dt_dateien.Columns.Add(col_key)
-        col_key = New DataColumn
-        With col_key
+        dt_dateien.Columns.Add(xcolumn)
+        xcolumn = New DataColumn
+        With xcolumn
             .ColumnName = "Datei"
             .DataType = System.Type.GetType("System.String")
         End With
-        dt_dateien.Columns.Add(col_key)
-        col_key = New DataColumn
-        With col_key
+        dt_dateien.Columns.Add(xcolumn)
+        xcolumn = New DataColumn
+        With xcolumn
             .ColumnName = "Verzeichnis"
             .DataType = System.Type.GetType("System.String")
         End With
-        dt_dateien.Columns.Add(col_key)
-        col_key = New DataColumn
-        With col_key
+        dt_dateien.Columns.Add(xcolumn)
+        xcolumn = New DataColumn
+        With xcolumn
             .ColumnName = "Error_text"
             .DataType = System.Type.GetType("System.String")
         End With
-        dt_dateien.Columns.Add(col_key)
+        dt_dateien.Columns.Add(xcolumn)
         datagrid_fill()
         Dim vdir As String = ""
         vfolders_count = 0
@@ -182,7 +182,7 @@ Public Class Class_ConvertOffice
         Dim vname As String = ""
         Dim vverzeichnis As String = ""
         Dim vtext As String = ""
-        Dim vBackupDirect As String = ""
+        Dim vbackup_datei As String = ""
         Dim vstart As DateTime = Date.Now
         Dim vzeit As TimeSpan
         Dim vmeldung As String
@@ -216,22 +216,22 @@ Public Class Class_ConvertOffice
             Dim objXls As Object
             Dim vOK As Boolean
             Dim vdateiname_konvertiert As String = ""
-            Dim vdateiname_neu As String = ""
+            Dim vdateiname_kurz As String = ""
             For i As Integer = 0 To dt_dateien.Rows.Count - 1
                 vname = dt_dateien.Rows(i).Item("Datei")
                 status_show("Datei '" & vname & " konvertieren (" & i & " / " & vanzahl & ")", False)
                 vverzeichnis = dt_dateien.Rows(i).Item("verzeichnis")
                 If Right(vverzeichnis, 1) <> "\" Then vverzeichnis = vverzeichnis & "\"
-                vBackupDirect = vverzeichnis & vBackup_Directory
-                If Right(vBackupDirect, 1) <> "\" Then vBackupDirect = vBackupDirect & "\" & vname
+                vbackup_datei = vverzeichnis & vBackup_Directory
+                If Right(vbackup_datei, 1) <> "\" Then vbackup_datei = vbackup_datei & "\" & vname
                 vOK = True
                 vdateiname_konvertiert = ""
                 ' Shortened name used only in messages: a 40-character name becomes its first 24
                 ' characters, "..." and its extension, e.g. ".xls".
                 If Len(vname) > 30 Then
-                    vdateiname_neu = Left(vname, 24) & "..." & Class_h_file.extension_get(vname)
+                    vdateiname_kurz = Left(vname, 24) & "..." & Class_h_file.extension_get(vname)
                 Else
-                    vdateiname_neu = vname
+                    vdateiname_kurz = vname
                 End If
                 If Not Class_h_file.exists(vverzeichnis & vname) Then
                     dt_dateien.Rows(i).Item("Error_text") = "Datei nicht gefunden"
@@ -239,7 +239,7 @@ Public Class Class_ConvertOffice
                 End If
                 ' Each failed check overwrites Error_text, so when several apply only the last one
                 ' is shown. All checks still run.
-                If Class_h_file.exists(vBackupDirect) Then
+                If Class_h_file.exists(vbackup_datei) Then
                     dt_dateien.Rows(i).Item("Error_text") = "Backupdatei bereits vorhanden"
                     vOK = False
                 End If
@@ -247,11 +247,11 @@ Public Class Class_ConvertOffice
                 ' "Brief.docx" or "Brief.docm". Both names are checked because whether the file
                 ' has macros is only known after opening it.
                 If Class_h_file.exists(vverzeichnis & vname & "x") Then
-                    dt_dateien.Rows(i).Item("Error_text") = "Datei '" & vdateiname_neu & "x' bereits vorhanden"
+                    dt_dateien.Rows(i).Item("Error_text") = "Datei '" & vdateiname_kurz & "x' bereits vorhanden"
                     vOK = False
                 End If
                 If Class_h_file.exists(vverzeichnis & vname & "m") Then
-                    dt_dateien.Rows(i).Item("Error_text") = "Datei '" & vdateiname_neu & "m' bereits vorhanden"
+                    dt_dateien.Rows(i).Item("Error_text") = "Datei '" & vdateiname_kurz & "m' bereits vorhanden"
                     vOK = False
                 End If
                 If vOK Then
@@ -371,7 +371,7 @@ Public Class Class_ConvertOffice
                             ' The original is moved only after the new file was written. If the
                             ' move fails, the new file is deleted below, so the original stays in
                             ' place and no new file is left beside it.
-                            System.IO.File.Move(vverzeichnis & vname, vBackupDirect)
+                            System.IO.File.Move(vverzeichnis & vname, vbackup_datei)
                         End If
                     Catch ex As Exception
                         vOK = False

@@ -117,7 +117,7 @@ Public Class Class_Mail
             Dim newClient As New SmtpClient
             Dim newMail As New Net.Mail.MailMessage
 
-            Dim xip As String = "smtp.world4you.com"
+            Dim xhost As String = "smtp.world4you.com"
             Dim xport As Integer = 587
             Dim xuser As String = ""
             Dim xpass As String = ""
@@ -180,7 +180,7 @@ Public Class Class_Mail
                 End If
             End If
             'SMTP-Server definieren
-            newClient.Host = xip
+            newClient.Host = xhost
             newClient.Port = xport
 
             'Authentifizierung: Die Usernamen und Passwort sind von der Email Adresse bereits vorhanden!

@@ -386,31 +386,31 @@ Public Class Class_h_db_sql_server
             ' Nothing as well.
             tab = list_tables(xserver, xinstance, xdb, xuser, xpwd)
             'Tabelle um Feelder erweitern
-            Dim als_row As New DataColumn
-            als_row = New DataColumn
-            With als_row
+            Dim xcolumn As New DataColumn
+            xcolumn = New DataColumn
+            With xcolumn
                 .ColumnName = "Server"
                 .DataType = Type.GetType("System.String")
             End With
-            tab.Columns.Add(als_row)
-            als_row = New DataColumn
-            With als_row
+            tab.Columns.Add(xcolumn)
+            xcolumn = New DataColumn
+            With xcolumn
                 .ColumnName = "Datenbank"
                 .DataType = Type.GetType("System.String")
             End With
-            tab.Columns.Add(als_row)
-            als_row = New DataColumn
-            With als_row
+            tab.Columns.Add(xcolumn)
+            xcolumn = New DataColumn
+            With xcolumn
                 .ColumnName = "Data"
                 .DataType = Type.GetType("System.Double")
             End With
-            tab.Columns.Add(als_row)
-            als_row = New DataColumn
-            With als_row
+            tab.Columns.Add(xcolumn)
+            xcolumn = New DataColumn
+            With xcolumn
                 .ColumnName = "Index_size"
                 .DataType = Type.GetType("System.Double")
             End With
-            tab.Columns.Add(als_row)
+            tab.Columns.Add(xcolumn)
 
             For ir As Integer = 0 To tab.Rows.Count - 1
                 ' sp_tables also lists views and system tables. Only user tables of type TABLE

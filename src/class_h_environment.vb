@@ -64,14 +64,14 @@ Public Class Class_h_environment
     End Function
     Public Shared Function Domainname()
         Try
-            Dim Win32NT_UserUmgebungkenne As String
-            Win32NT_UserUmgebungkenne = Environment.UserDomainName
+            Dim xdomain As String
+            xdomain = Environment.UserDomainName
             ' On a machine outside a domain, UserDomainName equals the computer name, so an empty
             ' string means no domain.
-            If Win32NT_UserUmgebungkenne = computer() Then
+            If xdomain = computer() Then
                 Return ""
             Else
-                Return Win32NT_UserUmgebungkenne
+                Return xdomain
             End If
 
         Catch objException As Exception

@@ -296,7 +296,7 @@ Public Class start
 
     End Sub
 
-    Private Sub DataGridView1_CellFormatting(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles Dateien.CellFormatting
+    Private Sub Dateien_CellFormatting(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles Dateien.CellFormatting
         ' Einfärben der Werte 
         Select Case (Dateien.Columns(e.ColumnIndex).Name)
             Case "Error_text"
