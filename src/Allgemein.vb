@@ -293,7 +293,7 @@ Module Allgemein
         tooltip1.SetToolTip(f.chb_Subdirs, "mit Unterverzeichnissen (rekursiv)")
 
 
-        f.Label2.Text = "Dateien in das Office 2007 Format (.docx, .xslx) konvertieren, " & _
+        f.Label2.Text = "Dateien in das Office 2007 Format (.docx, .xlsx) konvertieren, " & _
                         "Originaldateien werden in das Unterverzeichnis '" & vBackup_Directory & "' gesichert."
 
         f.Text = vcaption

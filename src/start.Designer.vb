@@ -241,7 +241,7 @@ Partial Class start
         Me.Label2.Name = "Label2"
         Me.Label2.Size = New System.Drawing.Size(935, 13)
         Me.Label2.TabIndex = 29
-        Me.Label2.Text = "Dateien in das Office 2007 Format (.docx, .xslx) konvertieren"
+        Me.Label2.Text = "Dateien in das Office 2007 Format (.docx, .xlsx) konvertieren"
         '
         'verzeichnis_btn
         '
