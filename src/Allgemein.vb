@@ -95,12 +95,7 @@ Module Allgemein
     End Sub
 
     Function start_01() As Boolean
-        Dim cl_convertoffice As New Class_ConvertOffice
-
-        Dim vverzeichnis_formular As String
-
         vverzeichnis_programm = Class_h.programm_verzeichnis
-        vverzeichnis_formular = ""
 
         ' Written before the settings file is read, so this entry always uses vlog_file as main
         ' set it.
@@ -146,8 +141,6 @@ Module Allgemein
                 If V_Option_Excel = True Then f.Excel.Checked = True
             End If
 
-        Else
-            vverzeichnis_programm = vverzeichnis_programm
         End If
 
         ' These keys are read even when the settings file does not exist.
@@ -163,11 +156,6 @@ Module Allgemein
         If class_h_directory.exists(V_verzeichnis) = True Then
             vverzeichnis = V_verzeichnis
         End If
-
-        Try
-        Catch x9 As Exception
-
-        End Try
 
         v_db_server = class_h.ini_einlesen(vini_datei, "SQL_Server")
         v_db_name = class_h.ini_einlesen(vini_datei, "SQL_DB")
@@ -196,7 +184,7 @@ Module Allgemein
     ''' True.
     ''' </summary>
     Function start_05() As Boolean
-        Dim xcolumn As New System.Data.DataColumn
+        Dim xcolumn As System.Data.DataColumn
 
         ' Tabellen definieren - real und virtuell
         Try
@@ -298,8 +286,6 @@ Module Allgemein
 
         f.Text = vcaption
         f.Label_version.Text = vversion
-
-        Dim cl_convertoffice As New Class_ConvertOffice
 
         ' Set by start_08 when Word or Excel could not be started.
         If vstart_abbruch = True Then

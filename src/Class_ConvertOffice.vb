@@ -36,7 +36,6 @@ Public Class Class_ConvertOffice
         dt_dateien = New Data.DataTable
         dt_dateien.TableName = "dateien"
         Dim xcolumn As DataColumn = New DataColumn
-        xcolumn = New DataColumn
         With xcolumn
             .ColumnName = "ID"
             .DataType = System.Type.GetType("System.Int32")
@@ -167,8 +166,6 @@ Public Class Class_ConvertOffice
         status_show("", False)
         status_fehler_show("", False)
         dt_Mail_messages.Clear()
-        status_show("", False)
-        status_fehler_show("", False)
         'Prüfungen
         If Not start_01_prüfen(xmanuell) Then
             beenden()
@@ -183,9 +180,6 @@ Public Class Class_ConvertOffice
         Dim vverzeichnis As String = ""
         Dim vtext As String = ""
         Dim vbackup_datei As String = ""
-        Dim vstart As DateTime = Date.Now
-        Dim vzeit As TimeSpan
-        Dim vmeldung As String
         Dim verror_anzahl As Integer
         Try
             If dt_dateien.Rows.Count = 0 Then
@@ -423,9 +417,7 @@ Line_start_02_convert_Ende:
         Return vreturn
     End Function
     Public Function start_01_prüfen(ByVal xmanuell As Boolean) As Boolean
-        Dim vreturn As Boolean = False
-        vreturn = True
-        Return vreturn
+        Return True
     End Function
     '###  DataGrid_fill() #########################################################################################
 
@@ -471,7 +463,6 @@ Line_start_02_convert_Ende:
     '###  beenden() ###############################################################################################
 
     Public Sub beenden()
-        Dim vclass_Mail As New Class_Mail
         Class_h_log.write_log(False, vlog_file, vlog_table, False, "Beenden()", "Ende", "")
         f.Timer_ende.Enabled = True
     End Sub

@@ -9,8 +9,6 @@ Imports System.Threading.Timer
 ''' </summary>
 Public Class Class_Mail
     Public Sub mail_erstellen()
-        Dim objConvertOffice As New Class_ConvertOffice
-
         Dim mail_text As String = mail_body()
 
         ' Stays False if the filter throws, for example when the table has no Error column; the

@@ -83,7 +83,7 @@ Public Class Class_h
             Dim daten As Byte() = System.Text.Encoding.UTF8.GetBytes(xtext)
             If xunicode Then daten = System.Text.Encoding.Unicode.GetBytes(xtext)
             Using aes As System.Security.Cryptography.Aes = System.Security.Cryptography.Aes.Create()
-                aes.Mode = CType(xmode, System.Security.Cryptography.CipherMode)
+                aes.Mode = xmode
                 Using enc As System.Security.Cryptography.ICryptoTransform = aes.CreateEncryptor(key, iv)
                     AES_Encrypt = Convert.ToBase64String(enc.TransformFinalBlock(daten, 0, daten.Length))
                 End Using

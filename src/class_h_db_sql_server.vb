@@ -14,7 +14,6 @@ Public Class Class_h_db_sql_server
             Dim tab As New DataTable
             myconn.ConnectionString = class_h_db.ConnectionString(2, xserver, xinstance, xdb, xuser, xpwd)
             myconn.Open()
-            mycmd = New OleDbCommand
             mycmd.Connection = myconn
             mycmd.CommandType = CommandType.StoredProcedure
             mycmd.CommandText = "sp_databases"
@@ -37,7 +36,6 @@ Public Class Class_h_db_sql_server
             Dim tab As New DataTable
             myconn.ConnectionString = class_h_db.ConnectionString(2, xserver, xinstance, xdb, xuser, xpwd)
             myconn.Open()
-            mycmd = New OleDbCommand
             mycmd.Connection = myconn
             ' DBCC SQLPERF(LOGSPACE) returns one row for every database on the server, so the rows
             ' are filtered to xdb afterwards. The second column (index 1) is the log size in MB.
@@ -74,7 +72,6 @@ Public Class Class_h_db_sql_server
             ' database named in xdb.
             myconn.ConnectionString = class_h_db.ConnectionString(2, xserver, xinstance, "master", xuser, xpwd)
             myconn.Open()
-            mycmd = New OleDbCommand
             mycmd.Connection = myconn
             ' OLE DB binds parameters by position through "?", so the name "@name" is ignored and
             ' only the order of the Parameters collection counts.
@@ -228,7 +225,6 @@ Public Class Class_h_db_sql_server
             ' No database is named, so the login's default database is used.
             myconn.ConnectionString = class_h_db.ConnectionString(2, xserver, xinstance, "", xuser, xpwd)
             myconn.Open()
-            mycmd = New OleDbCommand
             mycmd.CommandText = "Select @@Version"
             mycmd.Connection = myconn
             If IsDBNull(mycmd.ExecuteScalar) = True Then
@@ -253,7 +249,6 @@ Public Class Class_h_db_sql_server
             Dim tab As New DataTable
             myconn.ConnectionString = class_h_db.ConnectionString(2, xserver, xinstance, xdb, xuser, xpwd)
             myconn.Open()
-            mycmd = New OleDbCommand
             mycmd.Connection = myconn
             mycmd.CommandType = CommandType.StoredProcedure
             ' The only parameter is bound by position, so the order of this line and the next does
@@ -279,9 +274,7 @@ Public Class Class_h_db_sql_server
             Dim tab As New DataTable
             myconn.ConnectionString = class_h_db.ConnectionString(2, xserver, xinstance, "", xuser, xpwd)
             myconn.Open()
-            mycmd = New OleDbCommand
             mycmd.Connection = myconn
-            mycmd.CommandType = CommandType.StoredProcedure
             mycmd.CommandType = CommandType.StoredProcedure
             mycmd.Parameters.AddWithValue("@objname", xdb)
             ' Only the first result set (the database summary) is loaded here; the file list is
@@ -306,7 +299,6 @@ Public Class Class_h_db_sql_server
             Dim tab As New DataTable
             myconn.ConnectionString = class_h_db.ConnectionString(2, xserver, xinstance, "", xuser, xpwd)
             myconn.Open()
-            mycmd = New OleDbCommand
             mycmd.Connection = myconn
             mycmd.CommandType = CommandType.StoredProcedure
             mycmd.Parameters.AddWithValue("@objname", xdb)
@@ -334,7 +326,6 @@ Public Class Class_h_db_sql_server
             Dim tab As New DataTable
             myconn.ConnectionString = class_h_db.ConnectionString(2, xserver, xinstance, xdb, xuser, xpwd)
             myconn.Open()
-            mycmd = New OleDbCommand
             mycmd.Connection = myconn
             mycmd.CommandType = CommandType.StoredProcedure
             mycmd.CommandText = "sp_tables"
@@ -357,7 +348,6 @@ Public Class Class_h_db_sql_server
             Dim tab As New DataTable
             myconn.ConnectionString = class_h_db.ConnectionString(2, xserver, xinstance, xdb, xuser, xpwd)
             myconn.Open()
-            mycmd = New OleDbCommand
             mycmd.Connection = myconn
             mycmd.CommandType = CommandType.StoredProcedure
             ' With @objname, sp_spaceused returns one row for that object with the columns name,
@@ -376,18 +366,15 @@ Public Class Class_h_db_sql_server
         End Try
     End Function
     Public Shared Function list_tables_with_size(ByVal xserver As String, ByVal xinstance As String, ByVal xdb As String, ByVal xuser As String, ByVal xpwd As String) As DataTable
-        Dim mycmd As New OleDbCommand
         list_tables_with_size = Nothing
-        Dim myconn As New OleDbConnection
         Try
-            Dim tab As New DataTable
-            Dim tab_size As New DataTable
+            Dim tab As DataTable
+            Dim tab_size As DataTable
             ' If list_tables fails it returns Nothing, the next step throws, and the Catch returns
             ' Nothing as well.
             tab = list_tables(xserver, xinstance, xdb, xuser, xpwd)
             'Tabelle um Feelder erweitern
             Dim xcolumn As New DataColumn
-            xcolumn = New DataColumn
             With xcolumn
                 .ColumnName = "Server"
                 .DataType = Type.GetType("System.String")
@@ -436,7 +423,6 @@ Public Class Class_h_db_sql_server
             Class_h_log.write_log(Allgemein.vlog_eventlog, Allgemein.vlog_file, Allgemein.vlog_table, True, "SQL_Server", "list_tables_with_size()", Err.Description)
             Class_h.error_description = Err.Description
             list_tables_with_size = Nothing
-            myconn.Close()
         End Try
     End Function
 End Class
